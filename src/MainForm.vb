@@ -34,7 +34,7 @@ Public Class MainForm
             If DWC(i) Is Nothing Then
                 DWC(i) = New WebClient()
             End If
-            If DWC(i).IsBusy = False Then
+            If DWC(i).IsBusy = False AndAlso DownNum(i) = dwnum Then
                 AddHandler DWC(i).DownloadProgressChanged, AddressOf DWC_DPC
                 AddHandler DWC(i).DownloadFileCompleted, AddressOf DWC_DFC
                 DWC(i).DownloadFileAsync(urlstr, outstr)
@@ -80,13 +80,13 @@ Public Class MainForm
                 Exit For
             End If
         Next
-        If e.Error IsNot Nothing Then
-            StData(dwcno) = "ｴﾗｰ"
-            DownFile(DownNum(dwcno)).FileStatus = 4 ' エラー
+        If e.Cancelled = True Then
+            StData(dwcno) = "ｷｬﾝｾﾙ"
+            DownFile(DownNum(dwcno)).FileStatus = 2 ' キャンセル
         Else
-            If e.Cancelled = True Then
-                StData(dwcno) = "ｷｬﾝｾﾙ"
-                DownFile(DownNum(dwcno)).FileStatus = 2 ' キャンセル
+            If e.Error IsNot Nothing Then
+                StData(dwcno) = "ｴﾗｰ"
+                DownFile(DownNum(dwcno)).FileStatus = 4 ' エラー
             Else
                 StData(dwcno) = "完了"
                 DownFile(DownNum(dwcno)).FileStatus = 3 ' 完了
@@ -141,7 +141,7 @@ Public Class MainForm
         Dim fname As String
         Dim itmp As Long
 
-        Dim dmax As Integer = 5
+        Dim dmax As Integer = DataGridView1.Rows.Count - 1
         Select Case SysNum
             Case 0
                 Init_WC()
@@ -178,7 +178,7 @@ Public Class MainForm
                             If DownNum(i) < dmax Then
                                 Do
                                     DownNum(i) += 1
-                                Loop While DownFile(DownNum(i)).FileStatus <> 0
+                                Loop While DownFile(DownNum(i)).FileStatus <> 0 AndAlso DownNum(i) < dmax
                             Else
                                 DownNum(i) = -1
                             End If
@@ -221,7 +221,7 @@ Public Class MainForm
             SysNum = 0
             WCMax = 3
             For i As Integer = 1 To WCMax
-                DownNum(i) = i - 1
+                DownNum(i) = If(i - 1 < DataGridView1.Rows.Count, i - 1, -1)
             Next
         End If
         SysFlag = 3

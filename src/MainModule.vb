@@ -7,4 +7,8 @@ Module MainModule
         '0=Not in Download Queue, 1=Not Downloaded, 2=Downloaded, 
     End Structure
     Public Const PGVer As String = "0.01β"
+
+    Public Sub Main()
+        Application.Run(New MainForm())
+    End Sub
 End Module
