@@ -131,10 +131,11 @@ Namespace Mono.WebKit
             Dim open As New List(Of Node) From {New Node()}
             For Each m As Match In Tokens.Matches(html)
                 Dim current As Node = open(open.Count - 1)
+                Dim name As String = m.Groups(2).Value.ToUpperInvariant()
                 If m.Groups(4).Success Then
                     current.Kids.Add(New Node With {.Text = m.Value})
                 ElseIf m.Groups(2).Success AndAlso m.Groups(1).Value = "" Then
-                    Dim element As New Node With {.Tag = m.Groups(2).Value.ToUpperInvariant()}
+                    Dim element As New Node With {.Tag = name}
                     For Each a As Match In Attribute.Matches(m.Groups(3).Value)
                         element.Attributes &= " " & a.Groups(1).Value
                         If a.Groups(2).Success OrElse a.Groups(3).Success OrElse a.Groups(4).Success Then
@@ -142,9 +143,9 @@ Namespace Mono.WebKit
                         End If
                     Next
                     current.Kids.Add(element)
-                    If Array.IndexOf(Empty, element.Tag) < 0 AndAlso Not m.Groups(3).Value.EndsWith("/") Then open.Add(element)
+                    If Not element.IsEmpty AndAlso Not m.Groups(3).Value.EndsWith("/") Then open.Add(element)
                 ElseIf m.Groups(2).Success Then
-                    Dim at As Integer = open.FindLastIndex(Function(n) n.Tag = m.Groups(2).Value.ToUpperInvariant())
+                    Dim at As Integer = open.FindLastIndex(Function(n) n.Tag = name)
                     If at > 0 Then open.RemoveRange(at, open.Count - at)
                 End If
             Next
@@ -165,6 +166,13 @@ Namespace Mono.WebKit
             Next
         End Sub
 
+        ' An element that has no content and no end tag, such as BR.
+        Private ReadOnly Property IsEmpty As Boolean
+            Get
+                Return Array.IndexOf(Empty, Tag) >= 0
+            End Get
+        End Property
+
         Public ReadOnly Property InnerHTML As String
             Get
                 Return String.Concat(Kids.Select(Function(k) k.OuterHTML))
@@ -174,8 +182,9 @@ Namespace Mono.WebKit
         Public ReadOnly Property OuterHTML As String
             Get
                 If Tag Is Nothing Then Return Text & InnerHTML
-                If Array.IndexOf(Empty, Tag) >= 0 Then Return "<" & Tag & Attributes & ">"
-                Return "<" & Tag & Attributes & ">" & InnerHTML & "</" & Tag & ">"
+                Dim start As String = "<" & Tag & Attributes & ">"
+                If IsEmpty Then Return start
+                Return start & InnerHTML & "</" & Tag & ">"
             End Get
         End Property
     End Class
