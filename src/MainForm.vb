@@ -174,6 +174,7 @@ Public Class MainForm
                             SysNum = 0
                             SysFlag = 5
                             Menu_View()
+                            Exit Sub
                         Case 3, 5 ' 完了, 除外
                             If DownNum(i) < dmax Then
                                 Do
@@ -313,7 +314,7 @@ Public Class MainForm
                             pos_end = InStr(pos_start, cta.OuterHtml, ">")
                             strTmp = Mid(cta.OuterHtml, pos_start, pos_end - pos_start - 1)
                             If InStr(strTmp, "/") = 0 Then
-                                DownFile(rwnum).FileName = cta.InnerHtml
+                                DownFile(rwnum).FileName = Path.GetFileName(cta.InnerHtml)
                                 DownFile(rwnum).FileUrl = strTmp
                                 DownFile(rwnum).FileStatus = 0
                                 tagHit = True
@@ -327,7 +328,7 @@ Public Class MainForm
                                 ' URL名
                             Case 2
                                 ' 日付
-                                DownFile(rwnum).FileDate = Date.Parse(ctd.InnerHtml)
+                                Date.TryParse(ctd.InnerHtml, DownFile(rwnum).FileDate)
                             Case 3
                                 ' サイズ
                                 DownFile(rwnum).FileSize = ctd.InnerHtml

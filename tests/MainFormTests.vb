@@ -15,7 +15,7 @@ Public Class MainFormTests
     Shared Sub New()
         ' An item a line: its name, then the size of each of its files.
         Dim random As New Random(1)
-        For Each item In {"three 1000 2000 3000", "one 5000", "big 4000000 4000000 4000000",
+        For Each item In {"three 1000 2000 3000", "one 5000", "big 1000 4000000 4000000 4000000",
                           "mixed 1000 1000000 2000 1000000"}
             Dim spec As String() = item.Split(" "c)
             Directory.CreateDirectory(Path.Combine(Items, spec(0)))
@@ -162,13 +162,16 @@ Public Class MainFormTests
     <Fact>
     Sub StopCancelsTheRunningDownloads()
         Run(Sub(form)
+                ' The first file is there already: the three workers still take three files at once.
+                IO.File.Copy(Path.Combine(Items, "big", "big0.bin"), Path.Combine(Downloads, "big0.bin"))
                 Search(form, "http://archive.org/download/big/")
                 form.M05_Start.PerformClick()
-                WaitFor(Function() Statuses(form).All(Function(s) s = "処理中") AndAlso form.ToolStripStatusLabel1.Text.Contains("%"))
+                WaitFor(Function() Statuses(form).Skip(1).All(Function(s) s = "処理中") AndAlso form.ToolStripStatusLabel1.Text.Contains("%"))
                 form.M07_Stop.PerformClick()
                 WaitFor(Function() form.M05_Start.Enabled)
-                Assert.Equal({"ｷｬﾝｾﾙ", "ｷｬﾝｾﾙ", "ｷｬﾝｾﾙ"}, Statuses(form))
+                Assert.Equal({"除外", "ｷｬﾝｾﾙ", "ｷｬﾝｾﾙ", "ｷｬﾝｾﾙ"}, Statuses(form))
                 Assert.False(form.M07_Stop.Enabled)
+                Assert.False(form.SysTimer.Enabled)
             End Sub)
     End Sub
 
