@@ -232,7 +232,7 @@ Public Class MainForm
 
     Private Sub MainForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Visible = False
-        Me.Text &= " Version 0.01β"
+        Me.Text &= " Version " & PGVer
         ' ｱｲｺﾝの設定
         Me.Icon = My.Resources.s32_floppy
 
