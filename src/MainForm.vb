@@ -65,7 +65,7 @@ Public Class MainForm
     Private Sub DWC_DPC(ByVal sender As Object, ByVal e As DownloadProgressChangedEventArgs)
         For i As Integer = 1 To WCMax
             If sender Is DWC(i) Then
-                StData(i) = Format(CDbl(e.BytesReceived) / CDbl(e.TotalBytesToReceive), "0.0%")
+                StData(i) = Format(e.BytesReceived / e.TotalBytesToReceive, "0.0%")
                 Exit For
             End If
         Next
