@@ -293,9 +293,6 @@ Public Class MainForm
 
     Private Sub WebBrowser1_DocumentCompleted(sender As Object, e As WebBrowserDocumentCompletedEventArgs) Handles WebBrowser1.DocumentCompleted
         ' HTML読み込み完了の解析
-        Dim HtmlString As String = ""
-
-        Dim hitcount As Integer = 0
         Dim stcount As Integer
         Dim strTmp As String
         Dim pos_start As Integer
@@ -335,7 +332,6 @@ Public Class MainForm
                         End Select
                     End If
                 Next
-                hitcount += 1
                 If tagHit = True Then
                     rwnum += 1
                 End If
