@@ -38,7 +38,6 @@ Public Class MainForm
                 AddHandler DWC(i).DownloadProgressChanged, AddressOf DWC_DPC
                 AddHandler DWC(i).DownloadFileCompleted, AddressOf DWC_DFC
                 DWC(i).DownloadFileAsync(urlstr, outstr)
-                DownNum(i) = dwnum
                 DownFile(dwnum).FileStatus = 1                   ' 処理中
 
                 WCNum += 1
